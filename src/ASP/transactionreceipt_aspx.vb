@@ -255,7 +255,7 @@ Namespace ASP
             grid.PageSize = 10
             grid.AllowPaging = True
             CType(grid, IAttributeAccessor).SetAttribute("AutoPostBack", "true")
-            grid.HeaderStyle.CssClass = ".selnora-th"
+            grid.HeaderStyle.CssClass = "selnora-th"
             AddColumns(grid.Columns)
             Return grid
         End Function
