@@ -81,7 +81,7 @@ Namespace ASP
             uxfromDate = datePicker
             datePicker.InitializeAsUserControl(Me.Page)
             datePicker.ID = "uxfromDate"
-            CType(datePicker, Global.PELRAVIAControls_PELRAVIADatePicker).Width = 250
+            datePicker.Width = 250
             Return datePicker
         End Function
 
@@ -90,7 +90,7 @@ Namespace ASP
             uxToDate = datePicker
             datePicker.InitializeAsUserControl(Me.Page)
             datePicker.ID = "uxToDate"
-            CType(datePicker, Global.PELRAVIAControls_PELRAVIADatePicker).Width = 250
+            datePicker.Width = 250
             Return datePicker
         End Function
 
@@ -201,9 +201,7 @@ Namespace ASP
         End Function
 
         Public Sub BindDownloadButton(sender As Object, e As EventArgs)
-            Dim container As IDataItemContainer
             Dim downloadButton As Button = CType(sender, Button)
-            container = CType(downloadButton.BindingContainer, IDataItemContainer)
             downloadButton.CommandArgument = Convert.ToString(Me.Eval("TrId"), CultureInfo.CurrentCulture)
         End Sub
 
