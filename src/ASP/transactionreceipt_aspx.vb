@@ -58,10 +58,8 @@ Namespace ASP
         End Function
 
         Private Sub AddTransferTypeItems(items As ListItemCollection)
-            Dim intraItem As ListItem = CreateIntraBankItem()
-            items.Add(intraItem)
-            Dim interItem As ListItem = CreateInterBankItem()
-            items.Add(interItem)
+            items.Add(CreateIntraBankItem())
+            items.Add(CreateInterBankItem())
         End Sub
 
         Private Function BuildUxRadio() As RadioButtonList
@@ -206,11 +204,9 @@ Namespace ASP
         End Sub
 
         Private Sub BuildDownloadTemplate(container As Control)
-            Dim downloadButton As Button
             Dim parser As IParserAccessor = container
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                                    "))
-            downloadButton = BuildDownloadButton()
-            parser.AddParsedSubObject(downloadButton)
+            parser.AddParsedSubObject(BuildDownloadButton())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                                "))
         End Sub
 
@@ -226,20 +222,13 @@ Namespace ASP
         End Function
 
         Private Sub AddColumns(columns As DataControlFieldCollection)
-            Dim dateColumn As BoundField = BuildDateColumn()
-            columns.Add(dateColumn)
-            Dim idColumn As BoundField = BuildIdColumn()
-            columns.Add(idColumn)
-            Dim amountColumn As BoundField = BuildAmountColumn()
-            columns.Add(amountColumn)
-            Dim senderColumn As BoundField = BuildSenderColumn()
-            columns.Add(senderColumn)
-            Dim receiverColumn As BoundField = BuildReceiverColumn()
-            columns.Add(receiverColumn)
-            Dim statusColumn As BoundField = BuildStatusColumn()
-            columns.Add(statusColumn)
-            Dim downloadColumn As TemplateField = BuildDownloadColumn()
-            columns.Add(downloadColumn)
+            columns.Add(BuildDateColumn())
+            columns.Add(BuildIdColumn())
+            columns.Add(BuildAmountColumn())
+            columns.Add(BuildSenderColumn())
+            columns.Add(BuildReceiverColumn())
+            columns.Add(BuildStatusColumn())
+            columns.Add(BuildDownloadColumn())
         End Sub
 
         Private Function BuildUxTrView() As GridView
@@ -259,26 +248,17 @@ Namespace ASP
         End Function
 
         Private Sub BuildContent(container As Control)
-            Dim radio As RadioButtonList
-            Dim fromDate, toDate As usercontrols_tssipldatepicker_ascx
-            Dim showButton As Button
-            Dim grid As GridView
             Dim parser As IParserAccessor = container
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 466, True))
-            radio = BuildUxRadio()
-            parser.AddParsedSubObject(radio)
+            parser.AddParsedSubObject(BuildUxRadio())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(466, 285, True))
-            fromDate = BuildUxFromDate()
-            parser.AddParsedSubObject(fromDate)
+            parser.AddParsedSubObject(BuildUxFromDate())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                    </td>" & vbCrLf & "                    <td class=""bold"" style=""text-align: left; width: 150px"">To Date :</td>" & vbCrLf & "                    <td style=""text-align: left; width: 300px"">" & vbCrLf & "                        "))
-            toDate = BuildUxToDate()
-            parser.AddParsedSubObject(toDate)
+            parser.AddParsedSubObject(BuildUxToDate())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                    </td>" & vbCrLf & "                </tr>" & vbCrLf & vbCrLf & "                <tr class=""bg1"">" & vbCrLf & "                    <td style=""text-align: right;"" colspan=""4"">" & vbCrLf & "                        "))
-            showButton = BuildUxShow()
-            parser.AddParsedSubObject(showButton)
+            parser.AddParsedSubObject(BuildUxShow())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                    </td>" & vbCrLf & "                </tr>" & vbCrLf & "            </table>" & vbCrLf & "            <table cellpadding=""0"" cellspacing=""0"" width=""100%""  >" & vbCrLf & "                <tr>" & vbCrLf & "                    <td class=""grid"" align=""center""> " & vbCrLf & "                         "))
-            grid = BuildUxTrView()
-            parser.AddParsedSubObject(grid)
+            parser.AddParsedSubObject(BuildUxTrView())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                        </td>" & vbCrLf & "                    </tr>" & vbCrLf & "                </table>" & vbCrLf & "               " & vbCrLf & vbCrLf & "        </fieldset>" & vbCrLf & "    </div>" & vbCrLf & vbCrLf))
         End Sub
 
