@@ -182,7 +182,6 @@ Namespace ASP
             Dim column As New BoundField()
             column.HeaderText = "Status"
             column.DataField = "TrStatus"
-            column.ItemStyle.Wrap = True
             StyleStatusColumn(column.ItemStyle)
             Return column
         End Function
